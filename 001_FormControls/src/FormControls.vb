@@ -1,4 +1,4 @@
-Public Class FormControls
+Partial Public Class FormControls
 
     ''' <summary>
     ''' This single-line field starts empty, 200 pixels wide and disabled, so a form must enable

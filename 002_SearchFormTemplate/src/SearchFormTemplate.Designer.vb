@@ -19,14 +19,14 @@ Partial Public Class SearchForm
     Friend WithEvents cmdShowMatches As System.Windows.Forms.Button
     Public WithEvents cmdSelect As System.Windows.Forms.Button
     Public WithEvents cmdCancel As System.Windows.Forms.Button
-    Public MyText1 As FormControls.MyText
+    Public MyText1 As FormControls.FormControls.MyText
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     <DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label
-        Me.MyText1 = New FormControls.MyText
+        Me.MyText1 = New FormControls.FormControls.MyText
         Me.cmdShowMatches = New System.Windows.Forms.Button
         Me.DataGrid1 = New System.Windows.Forms.DataGrid
         Me.cmdSelect = New System.Windows.Forms.Button

@@ -28,9 +28,12 @@ Public Class DataAccessClass
         Try
             Dim cmd As New SqlClient.SqlCommand(pCmd, conn)
             cmd.CommandType = CommandType.Text
+            conn.Open()
             cmd.ExecuteNonQuery()
         Catch e As Exception
             res = "Update failed"
+        Finally
+            conn.Close()
         End Try
         Return res
     End Function
