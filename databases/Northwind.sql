@@ -12,6 +12,7 @@ CREATE TABLE Customers (
     Phone NVARCHAR(24) COLLATE NOCASE,
     Fax NVARCHAR(24) COLLATE NOCASE
 );
+INSERT INTO Customers VALUES ('ABBEY', 'Abbey Books', 'Al Abbey', 'Owner', '0 Low St', 'Hull', NULL, 'HU1 0AA', 'UK', '01482 000000', NULL);
 INSERT INTO Customers VALUES ('ALPHA', 'Alpha Traders', 'Ann Archer', 'Owner', '1 High St', 'Leeds', NULL, 'LS1 1AA', 'UK', '0113 000001', NULL);
 INSERT INTO Customers VALUES ('BRAVO', 'Bravo Foods', 'Ben Brown', 'Buyer', '2 Mill Rd', 'York', NULL, 'YO1 2BB', 'UK', '01904 000002', NULL);
 INSERT INTO Customers VALUES ('DELTA', 'Delta Goods', 'Dora Dean', 'Manager', '4 Quay', 'Hull', NULL, 'HU1 4DD', 'UK', '01482 000004', NULL);
