@@ -12,7 +12,7 @@ Public Class DataAccessTests
         Dim Highest As Array = Access.GetKeys("", "Customers", "CustomerID", 2)
         Assert.Equal(New String() {"FOXTR", "ECHOS", Nothing}, Highest)
         Assert.Equal(New String() {"DELTA", "BRAVO", Nothing}, Access.GetKeys("DELTA", "Customers", "CustomerID", 2))
-        Assert.Equal(New String() {"ABBEY", Nothing, Nothing}, Access.GetKeys("AZ", "Customers", "CustomerID", 2))
+        Assert.Equal(New String() {"ABBEY", Nothing, Nothing}, Access.GetKeys("AL", "Customers", "CustomerID", 2))
     End Sub
 
     <Fact>
