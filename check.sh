@@ -9,7 +9,7 @@ sql=$!
 trap 'kill $sql 2>/dev/null' EXIT
 for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-(cd tests/bin/Debug && xvfb-run -a mono "$runner" Tests.dll -parallel none -noappdomain -xml results.xml)
+(cd tests/bin/Debug && timeout 900 xvfb-run -a mono "$runner" Tests.dll -parallel none -noappdomain -xml results.xml)
 rc=$?
 total=$(grep -o 'total="[0-9]*"' tests/bin/Debug/results.xml | head -1 | grep -o '[0-9]*')
 failed=$(grep -o 'failed="[0-9]*"' tests/bin/Debug/results.xml | head -1 | grep -o '[0-9]*')

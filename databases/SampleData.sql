@@ -10,3 +10,4 @@ INSERT INTO Contacts VALUES ('C02', 'Abel', 'John', 'York');
 INSERT INTO Contacts VALUES ('C03', 'Baker', 'Anne', 'London');
 INSERT INTO Contacts VALUES ('C04', 'Cabot', 'Peter', 'Bath');
 INSERT INTO Contacts VALUES ('C05', 'Dunn', 'Lucy', 'Leeds');
+INSERT INTO Contacts VALUES ('C06', 'Evans', 'Tom', 'Hull');

@@ -2,15 +2,15 @@ Public Class FormControlsTests
     <Fact>
     Public Sub SelfLoadingComboListsTheTableSortedByDisplayName()
         Using Host As New Form
-            Dim Combo As New FormControls.FormControls.MySelfLoadingCombo With {.TableName = "Contacts", .DisplayName = "City", .ValueName = "ContactID"}
+            Dim Combo As New FormControls.FormControls.MySelfLoadingCombo With {.TableName = "Contacts", .DisplayName = "LastName", .ValueName = "ContactID"}
             Host.Controls.Add(Combo)
             Combo.LoadData()
-            Dim Cities As New List(Of String)
+            Dim Names As New List(Of String)
             For Each Item As Object In Combo.Items
-                Cities.Add(Combo.GetItemText(Item))
+                Names.Add(Combo.GetItemText(Item))
             Next
-            Assert.Equal(New String() {"Bath", "Leeds", "Leeds", "London", "York"}, Cities.Take(5))
-            Assert.Equal("C04", Combo.SelectedValue)
+            Assert.Equal(New String() {"Abbott", "Abel", "Baker", "Cabot"}, Names.Take(4))
+            Assert.Equal("C01", Combo.SelectedValue)
         End Using
     End Sub
 

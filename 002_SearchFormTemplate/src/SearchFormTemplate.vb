@@ -77,6 +77,7 @@ End Property
         dFile.ReadFile()
         ConnStr = dFile.ConnString
         dFile = Nothing
+        MyText1.Enabled = True
 
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShowMatches.Click
@@ -111,7 +112,9 @@ End Property
         ' With Delim "'", a cancel yields "''", a delimited empty key.
         KeyValue = Me.Delim & Me.Delim
         ' Hiding rather than closing keeps the instance alive so the caller can still read
-        ' KeyValue.
+        ' KeyValue. Setting DialogResult first ends ShowDialog cleanly (under Mono, Hide alone leaves
+        ' the owner disabled).
+        Me.DialogResult = DialogResult.Cancel
         Me.Hide()
     End Sub
 
@@ -119,6 +122,7 @@ End Property
         'Retrieve the Key Value for the particular row chosen
         'We cannot simply say their row index, because it may change depending on how the records are sorted...
         KeyValue = Me.Delim & dv(DataGrid1.CurrentRowIndex).Item(KeyField).ToString & Me.Delim
+        Me.DialogResult = DialogResult.OK
         Me.Hide()
     End Sub
 End Class

@@ -119,7 +119,7 @@ Public Class BaseForm
     '===== Handles data binding when the record in the data set changes =====
     Public Sub BindData()
 
-        ' Bind each field on the form to data in the dataview.
+        ' Bind each field on the form to the TableName table of ds, as Add, Save, Cancel and Delete use it.
         ' ControlName (field name) convention is txtField. For example: txtCustomerID matches CustomerID field in ds/dv
 
         ' The following code assumes that the fields on the form are named txtFieldName in the database.
@@ -145,7 +145,7 @@ Public Class BaseForm
                     ' The old bindings are cleared first because adding a second "text" binding to
                     ' the same control throws. Add also throws when dv has no column named
                     ' FieldName.
-                    ctl.DataBindings.Add("text", dv, FieldName) ' bind field control to data
+                    ctl.DataBindings.Add("text", ds, TableName & "." & FieldName) ' bind field control to data
                 Catch exc As Exception
                     MsgBox(FieldName & " is not a field in the current dataset", MsgBoxStyle.Critical, "Field name error")
                 End Try
@@ -303,8 +303,7 @@ Public Class BaseForm
             cmd.Parameters.AddWithValue("@KeyValue", KeyLiteralValue(KeyText))
             cmd.Connection = cn
 
-            Dim da As New SqlDataAdapter
-            da.SelectCommand = cmd
+            da.SelectCommand = cmd ' the form's da, which Delete builds its command from
             ' Fill adds rows to the existing TableName table, so old rows are cleared first so
             ' they don't pile up.
             If ds.Tables.Count > 0 Then
@@ -322,7 +321,6 @@ Public Class BaseForm
             End Try
 
             cmd = Nothing ' Destroy the commmand object
-            da = Nothing ' Destroy the data adapter object
 
             BindData()
         End If

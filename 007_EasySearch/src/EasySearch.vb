@@ -79,6 +79,7 @@ Partial Public Class EasySearch
         Dim pos As Integer = Me.BindingContext.Item(ds, TableName).Position
         ' Reads Tables(0), so this relies on the search table being the only table in ds.
         KeyValue = ds.Tables(0).Rows(pos).Item(KeyField).ToString
+        Me.DialogResult = DialogResult.OK ' ends ShowDialog cleanly under Mono too
         Me.Hide()
     End Sub
 

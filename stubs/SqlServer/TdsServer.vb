@@ -25,7 +25,6 @@ Module TdsServer
         Next
         Dim Listener As New TcpListener(IPAddress.Loopback, 1433)
         Listener.Start()
-        Console.WriteLine("SQL Server stand-in listening on 127.0.0.1:1433 with " & String.Join(", ", Databases.Keys))
         Do
             Dim Client As TcpClient = Listener.AcceptTcpClient()
             Dim Worker As New Thread(AddressOf New Session(Client).Run)
@@ -272,7 +271,7 @@ Module TdsServer
             For I As Integer = 0 To Reader.FieldCount - 1
                 Dim Declared As String = Reader.GetDataTypeName(I).ToUpper()
                 Kinds(I) = If(Declared.Contains("INT"), "I"c, If(Regex.IsMatch(Declared, "REAL|FLOA|DOUB"), "F"c, "S"c))
-                W.Write(0) : W.Write(CUShort(&H5))
+                W.Write(0) : W.Write(CUShort(&H9))
                 Select Case Kinds(I)
                     Case "I"c : W.Write(New Byte() {&H26, 8})
                     Case "F"c : W.Write(New Byte() {&H6D, 8})
