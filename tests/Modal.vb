@@ -11,12 +11,15 @@ Friend Module Modal
         AddHandler Ticker.Tick, Sub()
                                     For Each Shown As Form In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Visible AndAlso Not Seen.Contains(F)).ToList()
                                         Seen.Add(Shown)
-                                        Try
-                                            Handle(Shown)
-                                        Catch ex As Exception
-                                            If Failure Is Nothing Then Failure = ex
-                                            Shown.Close()
-                                        End Try
+                                        ' Posted, so that the timer ticks on while Handle opens windows of its own.
+                                        Shown.BeginInvoke(Sub()
+                                                              Try
+                                                                  Handle(Shown)
+                                                              Catch ex As Exception
+                                                                  If Failure Is Nothing Then Failure = ex
+                                                                  Shown.Close()
+                                                              End Try
+                                                          End Sub)
                                     Next
                                     Seen.RemoveAll(Function(F) Not F.Visible)
                                 End Sub

@@ -62,6 +62,7 @@ Public Class RowContainer
                 Exit Do
             End If
         Loop
+        KeyList = DAL.GetKeys(TopRecord, Table, KeyField, NumRows)
         LoadRows(KeyList)
     End Sub
 #End Region
@@ -70,14 +71,11 @@ Public Class RowContainer
     Public Sub LoadRows(ByVal KeyList)
         Dim RowNum As Integer = 0
         Dim MyRow As New MultiLineUserControl.UserControl1
-        For Each Ctrl As Control In Me.Controls
-            Dim strRowName As String = "Row" & RowNum.ToString
-            If Ctrl.Name = strRowName Then
-                MyRow = Ctrl
-                With MyRow
-                    .LoadRecord(KeyList(RowNum))
-                End With
-            End If
+        For RowNum = 1 To NumRows
+            MyRow = Me.Controls("Row" & RowNum.ToString)
+            With MyRow
+                .LoadRecord(KeyList(RowNum - 1))
+            End With
         Next
     End Sub
     Private Sub VScrollBar1_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrollBar1.Scroll

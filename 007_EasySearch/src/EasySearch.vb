@@ -94,6 +94,7 @@ Partial Public Class EasySearch
         Dim params As New List(Of SqlParameter)
 
         Try
+            If chkFuzzy.Checked Then fieldname = "%" ' Fuzzy search: the text may stand anywhere
             For Each searchwildcard In Me.Controls
                 If searchwildcard.Name.ToUpper.StartsWith("SEARCH") Then 'this is a search wildcard
                     If searchwildcard.Text.Length > 0 Then
@@ -103,7 +104,7 @@ Partial Public Class EasySearch
                         ' The part of a control's name after its six-letter "SEARCH" prefix is
                         ' used as the column name. For example, "SEARCHCity" with "Lo" typed adds
                         ' " AND City LIKE @p0", and @p0 gets "Lo%", which matches values starting
-                        ' with "Lo".
+                        ' with "Lo" (with Fuzzy search ticked, "%Lo%": values containing "Lo").
                         criteria &= " AND " & searchwildcard.Name.Substring(6) & " LIKE " & paramName
                         params.Add(New SqlParameter(paramName, fieldname & searchwildcard.Text & "%"))
                     End If
