@@ -6,8 +6,12 @@ export MONO_IOMAP=all
 dotnet build All.slnx -v q -nologo || exit 1
 mono stubs/SqlServer/bin/Debug/SqlServer.exe databases > /tmp/sqlserver-standin.log 2>&1 &
 sql=$!
-trap 'kill $sql 2>/dev/null' EXIT
-for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
+mono stubs/Chapter5WebService/bin/Debug/Chapter5WebService.exe > /tmp/webservice-standin.log 2>&1 &
+ws=$!
+trap 'kill $sql $ws 2>/dev/null' EXIT
+for port in 1433 80; do
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.2; done
+done
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 (cd tests/bin/Debug && timeout 900 xvfb-run -a mono "$runner" Tests.dll -parallel none -noappdomain -xml results.xml)
 rc=$?

@@ -41,6 +41,14 @@ Module Examples
                 For Each Row As DataRowView In View
                     Console.WriteLine(CType(Row.Row, SimpleFilter.dsCountries.CountriesRow).Country)
                 Next
+            Case "webservice"
+                Dim Service As New UseWS.localhost.Chapter5WebService
+                For Each Row As DataRow In Service.GetAllCustomers().Tables("Customers").Rows
+                    Console.WriteLine(Row("CustomerID") & "  " & Row("CompanyName"))
+                Next
+                Dim One As UseWS.localhost.dsOneCustomer = Service.GetOneCustomer("BRAVO")
+                One.Tables("Customers").Rows(0)("City") = "Ripon"
+                Console.WriteLine("Updated: " & Service.UpdateCustomers(One).Tables("Customers").Rows(0)("City"))
             Case Else
                 Console.WriteLine("Examples: formcontrols, easysearch, rowcontainer, dornelor, countries, webservice")
         End Select
