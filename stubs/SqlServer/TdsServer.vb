@@ -25,6 +25,7 @@ Module TdsServer
         Next
         Dim Listener As New TcpListener(IPAddress.Loopback, 1433)
         Listener.Start()
+        Console.WriteLine("SQL Server stand-in listening on 127.0.0.1:1433 with " & String.Join(", ", Databases.Keys))
         Do
             Dim Client As TcpClient = Listener.AcceptTcpClient()
             Dim Worker As New Thread(AddressOf New Session(Client).Run)
@@ -51,14 +52,21 @@ Module TdsServer
                 Do While Payload IsNot Nothing
                     Dim Out As New MemoryStream
                     Dim W As New BinaryWriter(Out, Encoding.Unicode)
-                    Select Case Type
-                        Case &H12 : PreLogin(W)
-                        Case &H10 : Login(Payload, W)
-                        Case &H1 : Batch(SkipHeaders(Payload), W)
-                        Case &H3 : Rpc(SkipHeaders(Payload), W)
-                        Case &H6 : Done(W, &HFD, &H20, 0, 0)
-                        Case Else : Done(W, &HFD, 0, 0, 0)
-                    End Select
+                    Try
+                        Select Case Type
+                            Case &H12 : PreLogin(W)
+                            Case &H10 : Login(Payload, W)
+                            Case &H1 : Batch(SkipHeaders(Payload), W)
+                            Case &H3 : Rpc(SkipHeaders(Payload), W)
+                            Case &H6 : Done(W, &HFD, &H20, 0, 0)
+                            Case Else : Done(W, &HFD, 0, 0, 0)
+                        End Select
+                    Catch ex As Exception When Not TypeOf ex Is IOException
+                        ' A request that this stand-in can't read is answered with an error.
+                        Out.SetLength(0)
+                        [Error](W, 50000, ex.Message)
+                        Done(W, &HFD, 2, 0, 0)
+                    End Try
                     Send(Out.ToArray())
                     Payload = ReadMessage(Type)
                 Loop
@@ -156,6 +164,8 @@ Module TdsServer
                 R.ReadByte()
                 Values.Add(New SqliteParameter(Name, ReadValue(R)))
             End While
+            ' As in SQL Server, SET options given inside sp_executesql end with it.
+            Dim Outer As Boolean() = {FmtOnly, Browse}
             If Proc.ToLower() <> "sp_executesql" Then
                 [Error](W, 2812, "Could not find stored procedure '" & Proc & "'.")
                 Done(W, &HFE, 2, 0, 0)
@@ -163,6 +173,7 @@ Module TdsServer
                 W.Write(CByte(&H79)) : W.Write(0)
                 Done(W, &HFE, 0, 0, 0)
             End If
+            FmtOnly = Outer(0) : Browse = Outer(1)
         End Sub
 
         Private Shared Function ReadValue(ByVal R As BinaryReader) As Object
@@ -210,12 +221,12 @@ Module TdsServer
             Dim Options As New Regex("SET\s+(FMTONLY|NO_BROWSETABLE)\s+(ON|OFF)\s*;?", RegexOptions.IgnoreCase)
             Dim Start As Integer = 0
             Try
-                For Each M As Match In Options.Matches(Text & " SET FMTONLY " & If(FmtOnly, "ON", "OFF"))
-                    Dim Sql As String = Text.Substring(Start, Math.Min(M.Index, Text.Length) - Start)
-                    If Sql.Trim() <> "" Then Statement(Sql, Values, W, DoneToken)
+                For Each M As Match In Options.Matches(Text)
+                    If Text.Substring(Start, M.Index - Start).Trim() <> "" Then Statement(Text.Substring(Start, M.Index - Start), Values, W, DoneToken)
                     If M.Groups(1).Value.ToUpper() = "FMTONLY" Then FmtOnly = M.Groups(2).Value.ToUpper() = "ON" Else Browse = M.Groups(2).Value.ToUpper() = "ON"
-                    Start = Math.Min(M.Index + M.Length, Text.Length)
+                    Start = M.Index + M.Length
                 Next
+                If Text.Substring(Start).Trim() <> "" Then Statement(Text.Substring(Start), Values, W, DoneToken)
                 Return True
             Catch ex As Exception When TypeOf ex Is SqliteException OrElse TypeOf ex Is NotSupportedException
                 [Error](W, 50000, ex.Message)
