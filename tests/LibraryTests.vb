@@ -82,7 +82,7 @@ Public Class LibraryTests
             Host.Show()
             Assert.Equal(3, Container.NumRows)
             Dim Shows = Function(Row As Integer) Container.Controls("Row" & Row).Controls(0).Text
-            Assert.StartsWith("CustomerID: FOXTR" & vbCrLf & "CompanyName: Foxtrot Market", Shows(1).Replace(vbLf, vbCrLf).Replace(vbCr & vbCr, vbCr))
+            Assert.Equal({"CustomerID: FOXTR", "CompanyName: Foxtrot Market"}, Shows(1).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Take(2))
             Assert.Contains("CustomerID: ECHOS", Shows(2))
             Container.TopRecord = "DELTA"
             Dim Bar As Control = Container.Controls("VScrollBar1")
