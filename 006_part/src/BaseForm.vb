@@ -183,6 +183,8 @@ Public Class BaseForm
 
     '========= Turns on inputs for editing an existing record =========
     Private Sub cmdEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdit.Click
+        ' Begins the edit that Cancel undoes (Mono's binding does not begin it itself); after a Delete there is no row to edit.
+        If Me.BindingContext(ds, TableName).Count > 0 Then Me.BindingContext(ds, TableName).Current.BeginEdit()
         Inputs(True)
     End Sub
     '=================================================================
