@@ -24,7 +24,9 @@ Public Class AppTests
                         If Row < 0 Then
                             Search.cmdCancel.PerformClick()
                         Else
-                            CType(Search.Controls("DataGrid1"), DataGrid).CurrentRowIndex = Row
+                            Dim Grid As DataGrid = CType(Search.Controls("DataGrid1"), DataGrid)
+                            Grid.Focus() ' as a click on a row does
+                            Grid.CurrentRowIndex = Row
                             Search.cmdSelect.PerformClick()
                         End If
                     End Sub)
@@ -50,6 +52,9 @@ Public Class AppTests
     <Fact>
     Public Sub FindListsPrefixMatchesAndShowsTheSelectedRecord()
         Using Form As ContactForm = Started()
+            Find(Form, " ab ", 0)
+            Assert.Equal("Abbott", Field(Form, "LastName").Text)
+            ' The dialog is kept, so the second Find fills the same grid again.
             Assert.Equal({"Abbott", "Abel"}, Find(Form, " ab ", 1))
             Assert.Equal("Abel", Field(Form, "LastName").Text)
             Assert.Equal("C02", Field(Form, "ContactID").Text)
@@ -81,6 +86,19 @@ Public Class AppTests
             Modal.Press(Form.cmdCancel)
             Assert.Equal("London", Field(Form, "City").Text)
             Assert.False(Field(Form, "City").Enabled)
+            ' After a Save, and after a Cancel, the next Cancel restores too.
+            Modal.Press(Form.cmdEdit)
+            Modal.Type(Field(Form, "City"), "Wells")
+            Modal.Press(Form.cmdSave)
+            For Each Typed As String In {"Rome", "Oslo"}
+                Modal.Press(Form.cmdEdit)
+                Modal.Type(Field(Form, "City"), Typed)
+                Modal.Press(Form.cmdCancel)
+                Assert.Equal("Wells", Field(Form, "City").Text)
+            Next
+            Modal.Press(Form.cmdEdit)
+            Modal.Press(Form.cmdSave)
+            Assert.Equal("Wells", Stored("C03")(0)("City"))
         End Using
     End Sub
 

@@ -100,7 +100,8 @@ End Property
         Dim da As New SqlDataAdapter
         da.SelectCommand = sqlComm  'Select Command property is the SQL statement that returns the dataset
 
-        'Initialize the DataSet and the View
+        'Initialize the DataSet and the View; the grid is unbound meanwhile, so that it takes up the new rows
+        DataGrid1.DataSource = Nothing
         ds.Clear()
         da.Fill(ds, TableName)
         dv = ds.Tables(0).DefaultView()
