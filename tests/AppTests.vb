@@ -3,22 +3,26 @@ Public Class AppTests
         Return Form.Controls("txt" & Name)
     End Function
 
+    Const Database As String = "Server=(local);database=SampleData;UID=sa;PWD=;"
+
     Private Shared Function Stored(ByVal Key As String) As DataRowCollection
         Dim Table As New DataTable
-        Dim Adapter As New SqlClient.SqlDataAdapter("SELECT * FROM Contacts WHERE ContactID = @Key", "Server=(local);database=SampleData;UID=sa;PWD=;")
+        Dim Adapter As New SqlClient.SqlDataAdapter("SELECT * FROM Contacts WHERE ContactID = @Key", Database)
         Adapter.SelectCommand.Parameters.AddWithValue("@Key", Key)
         Adapter.Fill(Table)
         Return Table.Rows
     End Function
 
     ' Find through the search dialog: types Text, shows the matches and selects row Row, or
-    ' cancels when Row is -1; returns the last names that the grid listed.
+    ' cancels when Row is -1; returns the last names that the grid listed. The dialog gets a pool of
+    ' one connection, so each Find needs the connection of the one before back.
     Private Shared Function Find(ByVal Form As ContactForm, ByVal Text As String, ByVal Row As Integer) As List(Of String)
         Dim Listed As New List(Of String)
         Modal.Drive(Sub() Form.cmdFind.PerformClick(),
                     Sub(Dialog)
                         Dim Search As SearchFormTemplate.SearchForm = CType(Dialog, SearchFormTemplate.SearchForm)
                         Search.MyText1.Text = Text
+                        Search.ConnStr = Database & "Max Pool Size=1;Connect Timeout=1"
                         Modal.Click(Search, "cmdShowMatches")
                         Listed.AddRange(From View As DataRowView In Search.dv Select CStr(View("LastName")))
                         If Row < 0 Then
@@ -139,7 +143,9 @@ Public Class AppTests
         Modal.Press(CType(Form.CancelButton, Button))
         Assert.Equal("Leeds", Field(Form, "City").Text)
         Assert.True(Form.Visible)
+        Dim Connection As SqlClient.SqlConnection = GetType(BaseForm).GetField("cn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form)
         Modal.Press(CType(Form.CancelButton, Button))
         Assert.True(Form.IsDisposed)
+        Assert.Equal(ConnectionState.Closed, Connection.State) ' the connection that Find opened
     End Sub
 End Class

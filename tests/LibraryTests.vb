@@ -32,9 +32,10 @@ Public Class LibraryTests
         End Sub
     End Class
 
-    ' Opens the search, fills the boxes, shows the matches and selects the first one, or cancels
-    ' when Pick is False; returns the keys listed, and what each message box said, with KeyValue.
-    Private Shared Function Search(ByVal LastName As String, ByVal City As String, ByVal Fuzzy As Boolean, ByVal Pick As Boolean, ByRef KeyValue As String) As List(Of String)
+    ' Opens the search, fills the boxes, shows the matches twice (on a pool of one connection), sorts
+    ' the grid by Sort as a header click does, and selects the first row, or cancels when Pick is
+    ' False; returns the keys listed, and what each message box said, with KeyValue.
+    Private Shared Function Search(ByVal LastName As String, ByVal City As String, ByVal Fuzzy As Boolean, ByVal Pick As Boolean, ByRef KeyValue As String, Optional ByVal Sort As String = "") As List(Of String)
         Dim Listed As New List(Of String)
         Dim Dialog As New ContactSearch
         Modal.Drive(Sub() Dialog.ShowDialog(),
@@ -47,7 +48,10 @@ Public Class LibraryTests
                         Dialog.Controls("SEARCHLastName").Text = LastName
                         Dialog.Controls("SEARCHCity").Text = City
                         Dialog.chkFuzzy.Checked = Fuzzy
+                        Dialog.ConnStr &= "Max Pool Size=1;Connect Timeout=1"
                         Dialog.cmdShowMatches.PerformClick()
+                        Dialog.cmdShowMatches.PerformClick()
+                        If Sort <> "" Then CType(CType(Dialog.BindingContext(Dialog.ds, "Contacts"), CurrencyManager).List, DataView).Sort = Sort
                         Listed.AddRange(From Row As DataRow In Dialog.ds.Tables(0).Rows Select CStr(Row("ContactID")))
                         Listed.Add("Select " & Dialog.cmdSelect.Enabled)
                         If Pick Then Dialog.cmdSelect.PerformClick() Else Dialog.cmdCancel.PerformClick()
@@ -64,18 +68,19 @@ Public Class LibraryTests
         Assert.Equal({"C01", "Select True"}, Search("a", "lee", False, True, Key))
         Assert.Equal({"C04", "C03", "C02", "C01", "Select True"}, Search("b", "", True, False, Key))
         Assert.Equal("", Key)
+        Search("ab", "", False, True, Key, "ContactID")
+        Assert.Equal("C01", Key)
     End Sub
 
     <Fact>
     Public Sub EasySearchWithoutMatchSaysSoAndKeepsSelectDisabled()
         Dim Key As String = Nothing
         Dim Listed As List(Of String) = Search("", "ee", False, False, Key)
-        Assert.Equal("Message " & Application.ProductName, Listed(0))
-        Assert.Equal("Select False", Listed(1))
+        Assert.Equal({"Message " & Application.ProductName, "Message " & Application.ProductName, "Select False"}, Listed)
     End Sub
 
     <Fact>
-    Public Sub RowContainerFillsWithRecordsAndScrollsFromTopRecord()
+    Public Sub RowContainerFillsWithRecordsAndScrollsToThePosition()
         Using Host As New Form With {.ClientSize = New Size(719, 400)}
             Dim Container As New MultiLineGridContainer.RowContainer With {.Table = "Customers", .KeyField = "CustomerID"}
             Host.Controls.Add(Container)
@@ -84,10 +89,12 @@ Public Class LibraryTests
             Dim Shows = Function(Row As Integer) Container.Controls("Row" & Row).Controls(0).Text
             Assert.Equal({"CustomerID: FOXTR", "CompanyName: Foxtrot Market"}, Shows(1).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Take(2))
             Assert.Contains("CustomerID: ECHOS", Shows(2))
-            Container.TopRecord = "DELTA"
             Dim Bar As Control = Container.Controls("VScrollBar1")
-            GetType(ScrollBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Bar, {New ScrollEventArgs(ScrollEventType.SmallIncrement, 1)})
+            Dim Scroll = Sub(Position As Integer) GetType(ScrollBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Bar, {New ScrollEventArgs(ScrollEventType.ThumbPosition, Position)})
+            Scroll(2)
             Assert.Equal({"DELTA", "BRAVO", "ALPHA"}, {1, 2, 3}.Select(Function(Row) Shows(Row).Substring(12, 5)))
+            Scroll(1)
+            Assert.Equal({"ECHOS", "DELTA", "BRAVO"}, {1, 2, 3}.Select(Function(Row) Shows(Row).Substring(12, 5)))
         End Using
     End Sub
 

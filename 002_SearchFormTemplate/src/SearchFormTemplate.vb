@@ -84,26 +84,27 @@ End Property
 
 
         'Instantiate the Connection and Command
-        Dim sqlConn As New SqlClient.SqlConnection
-        sqlConn.ConnectionString = ConnStr
-        sqlConn.Open()
+        Using sqlConn As New SqlClient.SqlConnection
+            sqlConn.ConnectionString = ConnStr
+            sqlConn.Open()
 
-        Dim sqlComm As New SqlClient.SqlCommand
-        ' Only the typed text is passed as a parameter; the appended '%' makes this a prefix
-        ' match, so "AB" finds "ABC" but not "CAB".
-        sqlComm.CommandText = "SELECT * FROM " & TableName & " WHERE " & SearchField & " LIKE @SearchText + '%'"
-        ' The text is upper-cased and trimmed first, so " ab " searches for "AB%".
-        sqlComm.Parameters.AddWithValue("@SearchText", Me.MyText1.Text.ToUpper().Trim())
-        sqlComm.Connection = sqlConn
+            Dim sqlComm As New SqlClient.SqlCommand
+            ' Only the typed text is passed as a parameter; the appended '%' makes this a prefix
+            ' match, so "AB" finds "ABC" but not "CAB".
+            sqlComm.CommandText = "SELECT * FROM " & TableName & " WHERE " & SearchField & " LIKE @SearchText + '%'"
+            ' The text is upper-cased and trimmed first, so " ab " searches for "AB%".
+            sqlComm.Parameters.AddWithValue("@SearchText", Me.MyText1.Text.ToUpper().Trim())
+            sqlComm.Connection = sqlConn
 
-        'The DataAdapter is the 'hook' from the Data Source to the DataSet
-        Dim da As New SqlDataAdapter
-        da.SelectCommand = sqlComm  'Select Command property is the SQL statement that returns the dataset
+            'The DataAdapter is the 'hook' from the Data Source to the DataSet
+            Dim da As New SqlDataAdapter
+            da.SelectCommand = sqlComm  'Select Command property is the SQL statement that returns the dataset
 
-        'Initialize the DataSet and the View; the grid is unbound meanwhile, so that it takes up the new rows
-        DataGrid1.DataSource = Nothing
-        ds.Clear()
-        da.Fill(ds, TableName)
+            'Initialize the DataSet and the View; the grid is unbound meanwhile, so that it takes up the new rows
+            DataGrid1.DataSource = Nothing
+            ds.Clear()
+            da.Fill(ds, TableName)
+        End Using
         dv = ds.Tables(0).DefaultView()
 
         'Bind the datagrid to the DataView

@@ -79,6 +79,8 @@ Public Class RowContainer
         Next
     End Sub
     Private Sub VScrollBar1_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrollBar1.Scroll
+        ' The scroll position counts records down from the highest key; past the last record the top stays.
+        TopRecord = If(DAL.GetKeys("", Table, KeyField, e.NewValue + 1)(e.NewValue), TopRecord)
         KeyList = DAL.GetKeys(TopRecord, Table, KeyField, NumRows)
         LoadRows(KeyList)
     End Sub

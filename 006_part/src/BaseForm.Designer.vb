@@ -4,6 +4,7 @@ Partial Class BaseForm
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
+            cn.Dispose() ' the connection that Find opens
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If

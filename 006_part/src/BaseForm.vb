@@ -206,7 +206,7 @@ Public Class BaseForm
             MsgBox("Record deleted", MsgBoxStyle.Information, "My app")
         Catch exc As Exception
             MsgBox("Error:  " & exc.Message)
-            Stop
+            If Debugger.IsAttached Then Stop
         End Try
     End Sub
     '=======================================
@@ -252,7 +252,7 @@ Public Class BaseForm
 
         Catch exc As Exception
             MsgBox("Error:  " & exc.Message)
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
         Inputs(False)
@@ -267,7 +267,7 @@ Public Class BaseForm
             Inputs(False) ' Turn off edit mode
         Catch exc As Exception
             MsgBox("Error:  " & exc.Message)
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
     End Sub
     '===============================================================
@@ -319,7 +319,10 @@ Public Class BaseForm
                 dv = ds.Tables(0).DefaultView ' ds table defaults to view of the first table
             Catch exc As Exception
                 MsgBox(exc.Message & vbNewLine & exc.Source)
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
+                cmdEdit.Enabled = False ' nothing was found to edit or delete
+                cmdDelete.Enabled = False
+                Exit Sub
             End Try
 
             cmd = Nothing ' Destroy the commmand object

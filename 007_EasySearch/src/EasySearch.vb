@@ -77,8 +77,8 @@ Partial Public Class EasySearch
     Private Sub cmdSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelect.Click
         'what is the selected row position?
         Dim pos As Integer = Me.BindingContext.Item(ds, TableName).Position
-        ' Reads Tables(0), so this relies on the search table being the only table in ds.
-        KeyValue = ds.Tables(0).Rows(pos).Item(KeyField).ToString
+        ' Reads the grid's list, which the grid sorts when a column header is clicked.
+        KeyValue = CType(Me.BindingContext.Item(ds, TableName), CurrencyManager).List(pos).Item(KeyField).ToString
         Me.DialogResult = DialogResult.OK ' ends ShowDialog cleanly under Mono too
         Me.Hide()
     End Sub
@@ -125,18 +125,19 @@ Partial Public Class EasySearch
                 criteria &= " ORDER BY " & OrderBy
             End If
 
-            Dim dataconn As New SqlConnection
-            dataconn.ConnectionString = ConnStr
-            dataconn.Open()
-            Dim cmd As New SqlCommand
-            cmd.CommandText = criteria
-            cmd.Parameters.AddRange(params.ToArray())
-            cmd.Connection = dataconn
-            ' Empties the previous search's rows so the grid shows only this search's results.
-            ds.Clear()
-            Dim da As New SqlDataAdapter
-            da.SelectCommand = cmd
-            da.Fill(ds, TableName)
+            Using dataconn As New SqlConnection
+                dataconn.ConnectionString = ConnStr
+                dataconn.Open()
+                Dim cmd As New SqlCommand
+                cmd.CommandText = criteria
+                cmd.Parameters.AddRange(params.ToArray())
+                cmd.Connection = dataconn
+                ' Empties the previous search's rows so the grid shows only this search's results.
+                ds.Clear()
+                Dim da As New SqlDataAdapter
+                da.SelectCommand = cmd
+                da.Fill(ds, TableName)
+            End Using
             If ds.Tables(TableName).Rows.Count = 0 Then
                 MsgBox("No records match", MsgBoxStyle.Exclamation, Application.ProductName)
                 ' Keeps Select disabled so it is never pressed against an empty table.
@@ -148,7 +149,8 @@ Partial Public Class EasySearch
             End If
         Catch ex As Exception
             MsgBox(criteria, MsgBoxStyle.Critical, "SQL Command failed")
-            Debugger.Break()
+            Me.cmdSelect.Enabled = False ' the rows were cleared
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
     End Sub
