@@ -64,6 +64,7 @@ Public Class AppTests
             Assert.Equal("C02", Field(Form, "ContactID").Text)
             Assert.True(Form.cmdEdit.Enabled And Form.cmdDelete.Enabled)
             Assert.Empty(Find(Form, "xyz", -1))
+            Assert.False(Form.SearchForm.cmdSelect.Enabled) ' no row to select
             Assert.False(Form.cmdEdit.Enabled Or Form.cmdDelete.Enabled)
         End Using
     End Sub

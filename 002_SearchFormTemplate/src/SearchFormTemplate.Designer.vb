@@ -87,6 +87,7 @@ Partial Public Class SearchForm
         ' 
         ' cmdSelect
         ' 
+        Me.cmdSelect.Enabled = False
         Me.cmdSelect.Location = New System.Drawing.Point(196, 246)
         Me.cmdSelect.Name = "cmdSelect"
         Me.cmdSelect.Size = New System.Drawing.Size(49, 23)

@@ -109,6 +109,7 @@ End Property
 
         'Bind the datagrid to the DataView
         DataGrid1.DataSource = dv
+        cmdSelect.Enabled = dv.Count > 0 ' Select reads the chosen row, so it needs a listed one
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         ' With Delim "'", a cancel yields "''", a delimited empty key.
