@@ -72,7 +72,7 @@ End Property
 
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SearchForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dFile As New DataAccessFileManager()
         dFile.ReadFile()
         ConnStr = dFile.ConnString
@@ -80,7 +80,7 @@ End Property
         MyText1.Enabled = True
 
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShowMatches.Click
+    Private Sub cmdShowMatches_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShowMatches.Click
 
 
         'Instantiate the Connection and Command

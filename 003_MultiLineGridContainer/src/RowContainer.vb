@@ -40,7 +40,7 @@ Public Class RowContainer
 #End Region
 
 #Region "Form Events"
-    Private Sub UserControl1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub RowContainer_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim RowNum As Integer = 1
         ' The loop always adds at least one row, even when the control is shorter than a row.
         Do
@@ -70,7 +70,7 @@ Public Class RowContainer
 #Region "Scroll Events"
     Public Sub LoadRows(ByVal KeyList)
         Dim RowNum As Integer = 0
-        Dim MyRow As New MultiLineUserControl.UserControl1
+        Dim MyRow As MultiLineUserControl.UserControl1
         For RowNum = 1 To NumRows
             MyRow = Me.Controls("Row" & RowNum.ToString)
             With MyRow
