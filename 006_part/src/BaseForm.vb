@@ -57,7 +57,7 @@ Public Class BaseForm
     '======== Current key value for table ========
     Private _KeyValue As String
     <CategoryAttribute("*My properties")> _
-    Public Property keyvalue() As String
+    Public Property KeyValue() As String
         Get
             Return _KeyValue
         End Get
@@ -162,7 +162,7 @@ Public Class BaseForm
 #Region " Control events "
 
     '========= Exits the form =========
-    Private Sub cmdClose_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
+    Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Me.Close()
     End Sub
     '=================================
@@ -352,10 +352,10 @@ Public Class BaseForm
     '===== Connect to default database used for the form =====
     Private Sub BaseForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ConnStr is only set here, so Find needs the form to have loaded first.
-        Dim DA As New DataAccessFileManager
-        DA.ReadFile()
-        ConnStr = DA.ConnString
-        DA = Nothing
+        Dim dFile As New DataAccessFileManager
+        dFile.ReadFile()
+        ConnStr = dFile.ConnString
+        dFile = Nothing
     End Sub
     '=======================================================
 
