@@ -90,11 +90,11 @@ Partial Public Class EasySearch
     Private Sub cmdShowMatches_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShowMatches.Click
         Dim criteria As String = ""
         Dim searchwildcard As Control
-        Dim fieldname As String = ""
+        Dim leadingWildcard As String = ""
         Dim params As New List(Of SqlParameter)
 
         Try
-            If chkFuzzy.Checked Then fieldname = "%" ' Fuzzy search: the text may stand anywhere
+            If chkFuzzy.Checked Then leadingWildcard = "%" ' Fuzzy search: the text may stand anywhere
             For Each searchwildcard In Me.Controls
                 If searchwildcard.Name.ToUpper.StartsWith("SEARCH") Then 'this is a search wildcard
                     If searchwildcard.Text.Length > 0 Then
@@ -106,7 +106,7 @@ Partial Public Class EasySearch
                         ' " AND City LIKE @p0", and @p0 gets "Lo%", which matches values starting
                         ' with "Lo" (with Fuzzy search ticked, "%Lo%": values containing "Lo").
                         criteria &= " AND " & searchwildcard.Name.Substring(6) & " LIKE " & paramName
-                        params.Add(New SqlParameter(paramName, fieldname & searchwildcard.Text & "%"))
+                        params.Add(New SqlParameter(paramName, leadingWildcard & searchwildcard.Text & "%"))
                     End If
                 End If
             Next
